@@ -129,8 +129,9 @@ Public Class frmMain
         Dim StartStatus As String = "5"
         Try
             Dim ServReg As Microsoft.Win32.RegistryKey = Nothing
-            ServReg = My.Computer.Registry.LocalMachine
-            StartStatus = ServReg.OpenSubKey("System\CurrentControlSet\Services\AirPrint", True).GetValue("Start", "5").ToString
+            ServReg = My.Computer.Registry.LocalMachine.OpenSubKey("System\CurrentControlSet\Services\AirPrint", True)
+            StartStatus = ServReg.GetValue("Start", "5").ToString
+            ServReg.Close()
         Catch ex As Exception
         End Try
 
