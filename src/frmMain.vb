@@ -15,9 +15,10 @@ Public Class frmMain
 
 
         ' The space after each "binPath=", "depend=" and "start=" is required by sc.exe. The inner
-        ' quotes keep the path and its switches as one binPath value. The service will not start
-        ' unless "Bonjour Service" exists.
-        ProcessRunHidden("sc.exe", "create AirPrint binPath= """ & InstallDir & "airprint.exe -R _ipp._tcp,_universal -s"" depend= ""Bonjour Service"" start= ""auto""")
+        ' quotes keep the path and its switches as one binPath value, and the escaped ones (\") keep
+        ' the spaces in the path from splitting it. The service will not start unless
+        ' "Bonjour Service" exists.
+        ProcessRunHidden("sc.exe", "create AirPrint binPath= ""\""" & InstallDir & "airprint.exe\"" -R _ipp._tcp,_universal -s"" depend= ""Bonjour Service"" start= ""auto""")
         ProcessRunHidden("sc.exe", "start AirPrint")
         ' This uses the newer advfirewall syntax and the next line the older "netsh firewall" one.
         ' Whichever one the system rejects fails unseen, because the output is hidden and the
@@ -32,7 +33,7 @@ Public Class frmMain
     End Sub
 
     Public Sub ProcessRunHidden(ByVal ProcessFile As String, ByVal ProcessArgs As String)
-        ' AppStartup is True only inside frmMain_Load.
+        ' AppStartup is True only inside frmMain_Load and while the status timer sets the list.
         If AppStartup = True Then Exit Sub
 
         Try
@@ -40,9 +41,9 @@ Public Class frmMain
             Proc.StartInfo.WindowStyle = ProcessWindowStyle.Hidden
             Proc.StartInfo.FileName = ProcessFile
             Proc.StartInfo.Arguments = ProcessArgs
-            ' Returns once the process starts, without waiting for it to finish or checking its
-            ' exit code.
+            ' Waits for the process to finish, without checking its exit code.
             Proc.Start()
+            Proc.WaitForExit()
         Catch ex As Exception
 
         End Try
@@ -50,16 +51,14 @@ Public Class frmMain
 
     Public Sub CopyStreamToFile(ByVal StreamName As String, ByVal FileName As String)
         Try
-            Dim MyStream As IO.Stream
             ' A missing resource returns Nothing, so .Length throws and the catch shows the target
             ' file name.
-            MyStream = GetEmbededFile(StreamName)
-            Dim MyFileStream As New System.IO.FileStream(FileName, IO.FileMode.OpenOrCreate)
-            Dim MyCounter As Long
-            For MyCounter = 1 To MyStream.Length
-                MyFileStream.WriteByte(CType(MyStream.ReadByte(), Byte))
-            Next
-            MyFileStream.Close()
+            Using MyStream As IO.Stream = GetEmbededFile(StreamName), MyFileStream As New System.IO.FileStream(FileName, IO.FileMode.Create)
+                Dim MyCounter As Long
+                For MyCounter = 1 To MyStream.Length
+                    MyFileStream.WriteByte(CType(MyStream.ReadByte(), Byte))
+                Next
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(ex.Message & " - " & FileName)
@@ -91,8 +90,9 @@ Public Class frmMain
     Public Sub ServiceConfig(ByVal ServiceName As String, ByVal StartupType As String)
         Try
             If AppStartup = True Then Exit Sub
-            ' The combo text is passed to sc.exe as it is.
-            Shell("sc.exe config " & ServiceName & " start= " & StartupType, AppWinStyle.Hide)
+            ' The combo text is passed to sc.exe, which calls Manual demand. It must finish before
+            ' the start or stop below.
+            Shell("sc.exe config " & ServiceName & " start= " & Replace(StartupType, "Manual", "demand"), AppWinStyle.Hide, True)
             ' Disabled stops the service, and any other type starts it.
             If LCase(StartupType) = "disabled" Then
                 ServiceManager(ServiceName, False)
@@ -108,7 +108,7 @@ Public Class frmMain
             If RunService = True Then
                 Shell("sc.exe start " & ServiceName, AppWinStyle.Hide)
             Else
-                Shell("sc.exe stop " & ServiceName, AppWinStyle.Hide)
+                Shell("sc.exe stop " & ServiceName, AppWinStyle.Hide, True)
             End If
         Catch ex As Exception
         End Try
@@ -135,7 +135,9 @@ Public Class frmMain
         Catch ex As Exception
         End Try
 
-        ' Windows Start values are 0 boot, 1 system, 2 automatic, 3 manual and 4 disabled.
+        ' Windows Start values are 0 boot, 1 system, 2 automatic, 3 manual and 4 disabled. Setting the
+        ' list's text raises SelectedIndexChanged, so AppStartup keeps ServiceConfig from running.
+        AppStartup = True
         Select Case StartStatus
             Case Is = "5"
                 bAirPrintServiceExists = False
@@ -160,6 +162,7 @@ Public Class frmMain
                 bAirPrintServiceExists = True
                 cboStartType.Enabled = True
         End Select
+        AppStartup = False
 
         ' Runs every 2000 ms, so the buttons follow changes made outside this form.
         If bAirPrintServiceExists = True Then

@@ -45,7 +45,7 @@ Public Class frmMainTests
         Loop
     End Sub
 
-    ' Long enough for one tick of the 2000 ms status timer, and for the stand-ins that it starts.
+    ' Long enough for one tick of the 2000 ms status timer, and for the stand-ins that a click starts.
     Private Sub WaitTick()
         Pump(2500)
     End Sub
@@ -57,7 +57,7 @@ Public Class frmMainTests
         End Using
     End Sub
 
-    ' The service installed (Auto) and shown so, with the log of that tick's own calls cleared.
+    ' The service installed (Auto) and shown so, with the log cleared.
     Private Sub ShowInstalled()
         SetStart(2)
         WaitTick()
@@ -111,10 +111,15 @@ Public Class frmMainTests
         WaitTick()
         Assert.Equal("Disabled", Main.cboStartType.Text)
         Assert.Equal({True, False, False, False}, Buttons())
+        ' Showing the state runs no sc.exe.
+        Assert.Equal("", Log())
     End Sub
 
     <Fact>
     Public Sub InstallCopiesTheEmbeddedFilesCreatesAndStartsTheServiceAndOpensTheFirewall()
+        ' A longer airprint.exe left from before is overwritten whole.
+        Directory.CreateDirectory(InstallDir)
+        File.WriteAllText(InstallDir & "airprint.exe", New String("x"c, 1000))
         WaitTick()
         MessageCloser.Start()
         Main.cmdInstall.PerformClick()
@@ -126,12 +131,14 @@ Public Class frmMainTests
                 Assert.Equal(Embedded.ToArray, File.ReadAllBytes(InstallDir & Name))
             End Using
         Next
-        ' The first four calls are the install's own; the tick that follows runs sc.exe config.
-        Dim InstallCalls As String() = File.ReadAllLines(StubsLog).Take(4).ToArray
-        Assert.Contains(InstallCalls, Function(Line) Line.StartsWith("sc.exe create AirPrint binPath= " & InstallDir & "airprint.exe ") AndAlso Line.EndsWith(" start= auto"))
-        Assert.Contains("sc.exe start AirPrint", InstallCalls)
-        Assert.Contains(InstallCalls, Function(Line) Line.StartsWith("netsh.exe advfirewall firewall add rule "))
-        Assert.Contains(InstallCalls, Function(Line) Line.StartsWith("netsh.exe firewall add allowedprogram "))
+        ' In order, each once the one before has ended; airprint.exe's path is quoted inside binPath.
+        Dim InstallCalls As String() = File.ReadAllLines(StubsLog)
+        Assert.Equal(4, InstallCalls.Length)
+        Assert.StartsWith("sc.exe create AirPrint binPath= """ & InstallDir & "airprint.exe"" -R ", InstallCalls(0))
+        Assert.EndsWith(" start= auto", InstallCalls(0))
+        Assert.Equal("sc.exe start AirPrint", InstallCalls(1))
+        Assert.StartsWith("netsh.exe advfirewall firewall add rule ", InstallCalls(2))
+        Assert.StartsWith("netsh.exe firewall add allowedprogram ", InstallCalls(3))
         Assert.Equal(2, Messages.Count)
         Assert.Equal("Auto", Main.cboStartType.Text)
         Assert.Equal({False, True, True, True}, Buttons())
@@ -151,9 +158,9 @@ Public Class frmMainTests
         ShowInstalled()
         Main.cboStartType.SelectedIndex = 1
         WaitTick()
-        Assert.Contains("sc.exe config AirPrint start= Manual", Log())
+        Assert.Contains("sc.exe config AirPrint start= demand", Log())
         Assert.Contains("sc.exe start AirPrint", Log())
-        ' The tick after it reads Start 3 and keeps Manual, so it runs no config of its own.
+        ' sc.exe's demand is Start 3, which the tick after it shows as Manual.
         Assert.Equal(2, File.ReadAllLines(StubsLog).Length)
         Assert.Equal("Manual", Main.cboStartType.Text)
 
